@@ -42,7 +42,13 @@ Public Class ComKST
         Dim m_BeginBoundary As String = m_sb.ToString()
         Dim m_PreFileFormData = System.Text.Encoding.UTF8.GetBytes(m_BeginBoundary)
         Console.WriteLine(m_BeginBoundary)
-        Dim m_Request = DirectCast(WebRequest.Create(New Uri(m_StrUrl)), HttpWebRequest)
+        Dim m_Request As HttpWebRequest
+        Try
+            m_Request = DirectCast(WebRequest.Create(New Uri(m_StrUrl)), HttpWebRequest)
+        Catch
+            m_fStream.Close()
+            Throw
+        End Try
         m_Request.Method = "POST"
         m_Request.AllowWriteStreamBuffering = False
         '默认为100秒超时

@@ -65,7 +65,7 @@ Partial Class FormKST
         Me.progressBar1.Location = New System.Drawing.Point(2, 2)
         Me.progressBar1.Name = "progressBar1"
         Me.progressBar1.Size = New System.Drawing.Size(505, 23)
-        Me.progressBar1.Style = System.Windows.Forms.ProgressBarStyle.Marquee
+        Me.progressBar1.Style = System.Windows.Forms.ProgressBarStyle.Continuous
         Me.progressBar1.TabIndex = 11
         '
         'textUrl
