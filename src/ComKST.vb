@@ -2,10 +2,9 @@ Imports System.Net
 Imports System.IO
 Imports System.Text
 ''' <summary>
-''' These three GUIDs must stay equal to ClassId, InterfaceId and EventsId, which COM registration
-''' uses to identify the class.
+''' COM registration identifies the class by ClassId, InterfaceId and EventsId.
 ''' </summary>
-<ComClass("edc0af90-9617-42d2-bd13-4b26aa3e5ece", "a4102f18-d1b2-4c42-b77d-535287d6ed5e", "b97bd0e3-272c-45f5-9e8e-5486dd5014c9")>
+<ComClass(ComKST.ClassId, ComKST.InterfaceId, ComKST.EventsId)>
 Public Class ComKST
     Public Const ClassId As String = "edc0af90-9617-42d2-bd13-4b26aa3e5ece"
     Public Const InterfaceId As String = "a4102f18-d1b2-4c42-b77d-535287d6ed5e"
