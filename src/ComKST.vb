@@ -103,11 +103,10 @@ Public Class ComKST
             Dim m_stream As Stream = m_webResponse.GetResponseStream()
             Dim m_streamReader As New StreamReader(m_stream)
             ' Only the first response line is returned.
-            Dim m_line As String = m_streamReader.ReadLine()
+            m_StrResp = m_streamReader.ReadLine()
             m_stream.Close()
             m_streamReader.Close()
             m_webResponse.Close()
-            m_StrResp = m_line
         Catch ex As System.Exception
             ' Failures here return "HTTP:" plus the exception text. Errors opening the file or
             ' creating the request reach the caller.
