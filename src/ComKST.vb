@@ -59,13 +59,13 @@ Public Class ComKST
         m_Length = m_fStream.Length
         m_Request.ContentLength = m_ContentLength
         '创建窗体对象
-        Dim m_modify As New FormKST()
-        m_modify.Text = m_StrPathFile
-        m_modify.textUrl.Text = m_StrUrl
+        Dim m_Form As New FormKST()
+        m_Form.Text = m_StrPathFile
+        m_Form.textUrl.Text = m_StrUrl
         Try
-            m_modify.progressBar1.Maximum = Integer.MaxValue
-            m_modify.progressBar1.Minimum = 0
-            m_modify.progressBar1.Value = 0
+            m_Form.progressBar1.Maximum = Integer.MaxValue
+            m_Form.progressBar1.Minimum = 0
+            m_Form.progressBar1.Value = 0
             Dim m_nReadBytes As Integer = 1024 * 4
             Dim m_Buffers = New Byte(m_nReadBytes - 1) {}
             Dim m_nTotalReadBytes As Long = 0
@@ -79,20 +79,20 @@ Public Class ComKST
                 ' Scales bytes to the bar range by an integer factor, e.g. 1,000,000 total bytes
                 ' gives 2147, and 500,000 bytes sent gives 1,073,500,000. Above Integer.MaxValue
                 ' total bytes the factor is 0.
-                m_modify.progressBar1.Value = m_nTotalReadBytes * (Integer.MaxValue \ m_ContentLength)
+                m_Form.progressBar1.Value = m_nTotalReadBytes * (Integer.MaxValue \ m_ContentLength)
                 Dim m_elapsed As TimeSpan = DateTime.Now - m_time
                 Dim m_second As Double = m_elapsed.TotalSeconds
-                m_modify.lblTime.Text = "已用时：" + m_second.ToString("F2") + "秒"
+                m_Form.lblTime.Text = "已用时：" + m_second.ToString("F2") + "秒"
                 ' Skips the speed until elapsed time is measurable, avoiding division by near
                 ' zero.
                 If m_second > 0.001 Then
                     ' Whole kilobytes only, e.g. 8192 bytes in 0.5 s gives 16.00 KB/秒.
-                    m_modify.lblSpeed.Text = "上传平均速度：" + ((m_nTotalReadBytes \ 1024) / m_second).ToString("0.00") + "KB/秒"
+                    m_Form.lblSpeed.Text = "上传平均速度：" + ((m_nTotalReadBytes \ 1024) / m_second).ToString("0.00") + "KB/秒"
                 End If
                 ' Measured against the whole body including headers, so file bytes alone stay
                 ' below 100%.
-                m_modify.lblState.Text = "已上传：" + (m_nTotalReadBytes * 100.0 / m_ContentLength).ToString("F2") + "%"
-                m_modify.lblSize.Text = (m_nTotalReadBytes / 1024 / 1024).ToString("F2") + "M" + "/" + (m_Length / 1024 / 1024).ToString("F2") + "M"
+                m_Form.lblState.Text = "已上传：" + (m_nTotalReadBytes * 100.0 / m_ContentLength).ToString("F2") + "%"
+                m_Form.lblSize.Text = (m_nTotalReadBytes / 1024 / 1024).ToString("F2") + "M" + "/" + (m_Length / 1024 / 1024).ToString("F2") + "M"
                 ' Lets the progress window repaint during this synchronous loop.
                 Application.DoEvents()
                 m_ReadBytes = m_Reader.Read(m_Buffers, 0, m_nReadBytes)
@@ -119,7 +119,7 @@ Public Class ComKST
                 m_Request = Nothing
             End If
         End Try
-        m_modify.Close()
+        m_Form.Close()
         Return m_StrResp
     End Function
 End Class
